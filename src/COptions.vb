@@ -34,9 +34,9 @@ Friend Class COptions
         Try
             Reset()
             If Len(optionsFilename) = 0 Then
-                ' The options file lives beside the executable; the file:\ prefix is stripped from
-                ' the code base to leave a plain path.
-                optionsFilename = Replace(Assembly.GetExecutingAssembly.GetName.CodeBase, "file:\", "")
+                ' The options file lives beside the executable; the code base is a file URI, whose
+                ' local path is the executable's path.
+                optionsFilename = New Uri(Assembly.GetExecutingAssembly.GetName.CodeBase).LocalPath
                 optionsFilename = Path.GetDirectoryName(optionsFilename)
                 optionsFilename = Path.Combine(optionsFilename, "Options.dat")
             End If

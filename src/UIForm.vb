@@ -109,6 +109,8 @@ Public Class UIForm
                 ' The statements after run() execute once it returns, and reset the display for
                 ' the ended game.
                 cpu.run()
+                ' A run ended by closing the window leaves the closed form as it is.
+                If shutdown Then Exit Sub
                 'End game
                 statusLinesDisplayed = 1
                 desiredStatusLines = 1
