@@ -70,7 +70,7 @@ Friend NotInheritable Class Player
             timer.Stop()
         End Try
         If failure IsNot Nothing Then ExceptionDispatchInfo.Capture(failure).Throw()
-        Assert.True(Me.steps.Count = 0, Me.steps.Count & " steps were left when the game ended")
+        Assert.True(Me.steps.Count = 0, Me.steps.Count & " steps were left when the game ended: " & String.Join(" | ", Messages))
     End Sub
 
     ''' <summary>Runs an action that starts another game from inside a step; that game takes the next steps.</summary>
@@ -119,7 +119,7 @@ Friend NotInheritable Class Player
             If index >= 0 Then
                 Dim handler As Action(Of Form) = handlers(index).Value
                 handlers.RemoveAt(index)
-                Run(Sub() handler(open))
+                Post(open, Sub() handler(open), False)
             End If
         Next
         If Now > deadline Then
@@ -128,28 +128,32 @@ Friend NotInheritable Class Player
                 open.Close()
             Next
         End If
-        ' A game is running (Restart is enabled) and waits for input: input given by the last step
-        ' has been taken once ReadLine or ReadChar has cleared it.
-        If inStep OrElse Not Form.mnuRestart.Enabled Then Return
+        ' A game is running (Restart is enabled) with no other window open and waits for input:
+        ' input given by the last step has been taken once ReadLine or ReadChar has cleared it.
+        If inStep OrElse forms.Count > 1 OrElse Not Form.mnuRestart.Enabled Then Return
         If Len(Form.inputLine) > 0 AndAlso Len(Form.inputChar) > 0 Then Return
         If steps.Count = 0 Then
             Form.Close()
         Else
-            Run(steps.Dequeue())
+            Post(Form, steps.Dequeue(), True)
         End If
     End Sub
 
-    Private Sub Run(ByVal action As Action)
-        Dim wasInStep As Boolean = inStep
-        inStep = True
-        Try
-            action()
-        Catch ex As Exception
-            If failure Is Nothing Then failure = ex
-            steps.Clear()
-        Finally
-            inStep = wasInStep
-        End Try
+    ' Steps and handlers run from the message loop, not inside Tick: a timer does not tick again
+    ' while its Tick runs, and a step may open a modal dialog or start another game.
+    Private Sub Post(ByVal target As Form, ByVal action As Action, ByVal isStep As Boolean)
+        If isStep Then inStep = True
+        target.BeginInvoke(New Action(
+            Sub()
+                Try
+                    action()
+                Catch ex As Exception
+                    If failure Is Nothing Then failure = ex
+                    steps.Clear()
+                Finally
+                    If isStep Then inStep = False
+                End Try
+            End Sub))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

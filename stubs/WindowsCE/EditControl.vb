@@ -14,9 +14,9 @@ Namespace Global.WindowsCEStandIn
             If box Is Nothing Then Return IntPtr.Zero
             Select Case msg
                 Case EM_GETLINECOUNT
-                    Return New IntPtr(LastLine(box) + 1)
+                    Return New IntPtr(LineFromChar(box, box.TextLength) + 1)
                 Case EM_LINEFROMCHAR
-                    Return New IntPtr(box.GetLineFromCharIndex(wParam.ToInt32()))
+                    Return New IntPtr(LineFromChar(box, wParam.ToInt32()))
                 Case EM_GETFIRSTVISIBLELINE
                     Return New IntPtr(FirstVisibleLine(box))
                 Case EM_LINESCROLL
@@ -24,25 +24,35 @@ Namespace Global.WindowsCEStandIn
                     Return New IntPtr(1)
                 Case WM_VSCROLL
                     ' SB_LINEUP, SB_LINEDOWN, SB_PAGEUP, SB_PAGEDOWN
-                    Dim page As Integer = Math.Max(1, box.ClientSize.Height \ box.Font.Height)
+                    Dim page As Integer = Math.Max(1, box.ClientSize.Height \ LineHeight(box))
                     Dim lines() As Integer = {-1, 1, -page, page}
                     If wParam.ToInt32() >= 0 AndAlso wParam.ToInt32() <= 3 Then ScrollLines(box, lines(wParam.ToInt32()))
             End Select
             Return IntPtr.Zero
         End Function
 
-        Private Shared Function LastLine(ByVal box As TextBoxBase) As Integer
-            Return box.GetLineFromCharIndex(box.TextLength)
+        ' Lines as displayed, wrapped lines counted, from 0 (Mono numbers them from 1).
+        Private Shared Function LineFromChar(ByVal box As TextBoxBase, ByVal index As Integer) As Integer
+            Return box.GetLineFromCharIndex(index) - box.GetLineFromCharIndex(0)
         End Function
 
+        Private Shared Function LineHeight(ByVal box As TextBoxBase) As Integer
+            If LineFromChar(box, box.TextLength) = 0 Then Return box.Font.Height
+            Return Math.Abs(box.GetPositionFromCharIndex(box.GetFirstCharIndexFromLine(1)).Y - box.GetPositionFromCharIndex(0).Y)
+        End Function
+
+        ' The view scrolls by pixels: the first visible line is the one nearest the top edge. How far
+        ' the text is scrolled is the distance of its first character from the top (Mono gives it
+        ' as a positive number).
         Private Shared Function FirstVisibleLine(ByVal box As TextBoxBase) As Integer
-            Return box.GetLineFromCharIndex(box.GetCharIndexFromPosition(New Point(1, 1)))
+            Dim height As Integer = LineHeight(box)
+            Return (Math.Abs(box.GetPositionFromCharIndex(0).Y) + height \ 2) \ height
         End Function
 
         ' ScrollToCaret scrolls just enough to show the caret: from the end of the text, moving the
         ' caret up to a line brings that line to the top of the view.
         Private Shared Sub ScrollLines(ByVal box As TextBoxBase, ByVal lines As Integer)
-            Dim target As Integer = Math.Max(0, Math.Min(LastLine(box), FirstVisibleLine(box) + lines))
+            Dim target As Integer = Math.Max(0, Math.Min(LineFromChar(box, box.TextLength), FirstVisibleLine(box) + lines))
             box.SelectionStart = box.TextLength
             box.ScrollToCaret()
             box.SelectionStart = box.GetFirstCharIndexFromLine(target)
