@@ -27,12 +27,15 @@ Friend NotInheritable Class Player
     Private failure As Exception
     Private deadline As Date
 
-    ''' <summary>Starts PocketZax with the given Options.dat, or with none, on the given platform.</summary>
+    ''' <summary>
+    ''' Starts PocketZax on the given platform with no Options.dat, or with the given text, where {0}
+    ''' stands for Folder.
+    ''' </summary>
     Public Sub New(Optional ByVal options As String = Nothing, Optional ByVal platform As String = "PocketPC")
         Environment.SetEnvironmentVariable("WINCE_PLATFORM", platform)
         Directory.CreateDirectory(Folder)
         File.Delete(OptionsFile)
-        If options IsNot Nothing Then File.WriteAllText(OptionsFile, options)
+        If options IsNot Nothing Then File.WriteAllText(OptionsFile, String.Format(options, Folder))
         Form = New UIForm()
         Form.Show()
         Application.DoEvents()
