@@ -22,6 +22,7 @@ Friend NotInheritable Class Player
 
     Private ReadOnly steps As New Queue(Of Action)
     Private ReadOnly handlers As New List(Of KeyValuePair(Of Type, Action(Of Form)))
+    Private ReadOnly handled As New List(Of Form)
     Private ReadOnly timer As New Timer With {.Interval = 20}
     Private inStep As Boolean
     Private failure As Exception
@@ -122,6 +123,7 @@ Friend NotInheritable Class Player
             If index >= 0 Then
                 Dim handler As Action(Of Form) = handlers(index).Value
                 handlers.RemoveAt(index)
+                handled.Add(open)
                 Post(open, Sub() handler(open), False)
             End If
         Next
@@ -161,6 +163,11 @@ Friend NotInheritable Class Player
 
     Public Sub Dispose() Implements IDisposable.Dispose
         timer.Dispose()
+        ' PocketZax leaves its modal dialogs to the finalizer, which under Mono may run after
+        ' GDI+ has shut down and then fail the run.
+        For Each dialog As Form In handled
+            dialog.Dispose()
+        Next
         If Not Form.IsDisposed Then Form.Dispose()
         Environment.SetEnvironmentVariable("WINCE_PLATFORM", Nothing)
         File.Delete(OptionsFile)
