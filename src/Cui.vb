@@ -88,7 +88,7 @@ Public Class CUI
         Else
             ' Ask for a file to save
 
-            strFilename = PocketZax.GetSaveFilename("Save game files|*.sav", ".sav")
+            strFilename = PocketZax.GetSaveFilename("Save game files|*.sav", ".sav", suggested)
             If Len(strFilename) > 0 Then
                 Return (strFilename)
             Else

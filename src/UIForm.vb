@@ -375,10 +375,13 @@ Public Class UIForm
                     ' 110).
                     picLogo.Location = New Point((Me.ClientRectangle.Width - picLogo.Width) * 0.5, (Me.ClientRectangle.Height - picLogo.Height) * 0.5)
                 End If
-                ' Every layout pass returns the status area to a single empty row.
-                statusLinesDisplayed = 1
-                desiredStatusLines = 1
-                currStatus(0) = ""
+                ' With no game running, a layout pass returns the status area to a single empty
+                ' row. During a game the rows the story wrote are kept.
+                If cpu Is Nothing Then
+                    statusLinesDisplayed = 1
+                    desiredStatusLines = 1
+                    currStatus(0) = ""
+                End If
                 If Not NoShowStatusText Then ShowStatusText()
                 EnableMenus()
 
@@ -681,9 +684,10 @@ Public Class UIForm
     Private Sub mnuOpenStory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpenStory.Click
         Dim filename As String = GetOpenFilename("Z-Machine games|*.dat;*.z3;*.z4;*.z5;*.z7;*.z8;*.blorb;*.blb;*.zblorb;*.zlb|All files|*.*")
         If Len(filename) > 0 Then
-            ' The session is already ended here, so LaunchStory is called without its
-            ' confirmation.
+            ' The player confirms here before the session is ended, so LaunchStory is called
+            ' without its confirmation.
             If Not cpu Is Nothing Then
+                If MsgBox("Your current game progress will be lost -- are you sure you wish to continue?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo) = vbNo Then Exit Sub
                 cpu.shutdown = True
                 cpu = Nothing
                 LayoutWindow()

@@ -187,17 +187,19 @@ Module UtilityModule
         ' An empty string means the dialog was cancelled.
         Return ""
     End Function
-    Function GetSaveFilename(ByVal Filter As String, ByVal FileExtension As String) As String
+    Function GetSaveFilename(ByVal Filter As String, ByVal FileExtension As String, ByVal DefaultName As String) As String
 
         If IsPocketPC() Then
             Dim ofd As SaveFileDialog = New SaveFileDialog()
             ofd.Filter = Filter
+            ofd.FileName = DefaultName
             If ofd.ShowDialog() = DialogResult.OK Then Return ofd.FileName()
         Else
             Dim sfd As New SmartphoneFileDialog
             Dim fn As String
             sfd.Filter = Filter
             sfd.SaveMode = True
+            sfd.txtFilename.Text = DefaultName
             If sfd.ShowDialog() = DialogResult.OK Then
                 fn = sfd.FileName
                 ' The extension is added only on the smartphone path. FileExtension must include

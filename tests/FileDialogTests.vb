@@ -2,7 +2,7 @@
 Public Class FileDialogTests
 
     ' Expands the tree from its root "\" along the folders of a path and selects the last node.
-    Private Shared Function SelectPath(ByVal dialog As SmartphoneFileDialog, ByVal target As String) As TreeNode
+    Friend Shared Function SelectPath(ByVal dialog As SmartphoneFileDialog, ByVal target As String) As TreeNode
         Dim node As TreeNode = dialog.treeFiles.Nodes(0)
         For Each part As String In target.Split({"/"c}, StringSplitOptions.RemoveEmptyEntries)
             node.Expand()

@@ -52,6 +52,16 @@ Public Class GameTests
                     End Using
                     form.ClearWindow(1)
                     Assert.Equal("", form.txtStatus.Text)
+                    Dim zui As CUI = DirectCast(GetType(UIForm).GetField("zui", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form), CUI)
+                    Dim oneRow As Integer = form.txtStatus.Height
+                    zui.splitScreen(2)
+                    zui.setCurrentWindow(1)
+                    zui.setCursorPosition(1, 1)
+                    zui.showString("West of House" & vbLf & "Score: 3")
+                    zui.setCurrentWindow(0)
+                    form.Height -= 10
+                    Assert.Equal("West of House" & vbCrLf & "Score: 3", form.txtStatus.Text)
+                    Assert.Equal(2 * oneRow, form.txtStatus.Height)
                 End Sub)
         End Using
     End Sub
@@ -65,6 +75,33 @@ Public Class GameTests
             Assert.Equal({"Unable to load story file: the file is too short to hold a Z-machine header."}, player.Messages)
             Assert.True(player.Form.picLogo.Visible)
             Assert.False(player.Form.mnuRestart.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OpenStoryDuringAGameAsksFirstAndOnlyYesReplacesIt()
+        Using player As New Player(platform:="SmartPhone")
+            Dim form As UIForm = player.Form
+            Dim first As String = player.WriteStory("minizork.z3", 3)
+            Dim second As String = player.WriteStory("advent.z5", 5)
+            Dim choose As Func(Of String, Action(Of SmartphoneFileDialog)) =
+                Function(story) Sub(dialog)
+                                    FileDialogTests.SelectPath(dialog, story)
+                                    dialog.mnuSelect.PerformClick()
+                                End Sub
+            player.WhenShown(choose(first))
+            player.Start(AddressOf form.mnuOpenStory.PerformClick,
+                Sub()
+                    player.WhenShown(choose(second))
+                    form.mnuOpenStory.PerformClick()
+                    Assert.Equal("minizork.    Score: 0. Moves: 0", form.txtStatus.Text)
+                    player.Answer = "Yes"
+                    player.WhenShown(choose(second))
+                    player.Nested(AddressOf form.mnuOpenStory.PerformClick)
+                End Sub,
+                Sub() Assert.StartsWith("advent ", form.txtStatus.Text))
+            Assert.Equal(2, player.Messages.Count)
+            Assert.All(player.Messages, Sub(m) Assert.Equal("Your current game progress will be lost -- are you sure you wish to continue?", m))
         End Using
     End Sub
 
@@ -223,6 +260,7 @@ Public Class GameTests
                     Dim full As Integer = form.txtOutput.Bottom
                     panel.Enabled = True
                     Assert.Equal(full - panel.Bounds.Height, form.txtOutput.Bottom)
+                    Assert.Equal("minizork.    Score: 0. Moves: 0", form.txtStatus.Text)
                     form.mnuShowHistory.PerformClick()
                     Assert.Equal(full, form.txtOutput.Bottom)
                 End Sub)
