@@ -261,7 +261,7 @@ Public Class UIForm
                     ' EM_LINESCROLL by totalLines - visibleLines puts the view back at the last
                     ' page of the text as it was before this append. The paging below counts from
                     ' that position.
-                    SendMessage(txtOutput.Handle, &HB6, 0, totalLines - visibleLines)
+                    SendMessage(txtOutput.Handle, EM_LINESCROLL, 0, totalLines - visibleLines)
                     outputQueue.Length = 0
                 End If
             End SyncLock
@@ -275,7 +275,7 @@ Public Class UIForm
             Else
                 'Scroll back to show start of paragraph or about 1.5 pages (whichever is less), 
                 '   then show more prompt
-                SendMessage(txtOutput.Handle, &HB6, 0, visibleLines - 2 - edgeOffset)
+                SendMessage(txtOutput.Handle, EM_LINESCROLL, 0, visibleLines - 2 - edgeOffset)
                 ' Counts the new lines still hidden after the first page. Example: paragraphLines
                 ' 30 and visibleLines 10 give 30 - 8 - 1 = 21 lines left for the more prompt.
                 scrollLinesRemaining = paragraphLines - (visibleLines - 2) - 1
@@ -289,7 +289,7 @@ Public Class UIForm
 
     Private Sub ShowMoreOutput()
         Dim visibleLines As Integer = GetOutputVisibleLines()
-        SendMessage(txtOutput.Handle, &HB6, 0, visibleLines - 1)
+        SendMessage(txtOutput.Handle, EM_LINESCROLL, 0, visibleLines - 1)
         ' Each key pages by one line less than a screen, so the last line stays visible. Example:
         ' 21 remaining with 10 visible rows goes 21, 12, 3, -6, and the prompt ends on the fourth
         ' key.
@@ -752,7 +752,7 @@ Public Class UIForm
 
     '====================================================================================================================
 
-    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrMorePrompt.Tick
+    Private Sub tmrMorePrompt_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrMorePrompt.Tick
         ' Blinks the more marker once per timer interval.
         lblMore.Visible = Not Me.lblMore.Visible
     End Sub
