@@ -43,7 +43,7 @@ Public Class SmartphoneFileDialog
         End Try
     End Sub
 
-    Private Sub TreeView1_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles treeFiles.AfterSelect
+    Private Sub treeFiles_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles treeFiles.AfterSelect
         If SaveMode = False Then
             If e.Node.ImageIndex = icoFile Then
                 mnuSelect.Enabled = True
@@ -57,7 +57,7 @@ Public Class SmartphoneFileDialog
         End If
     End Sub
 
-    Private Sub TreeView1_BeforeExpand(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles treeFiles.BeforeExpand
+    Private Sub treeFiles_BeforeExpand(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles treeFiles.BeforeExpand
         If e.Node.ImageIndex = icoFile Then Exit Sub
         Try
             'remove dummy child node and add actual child nodes
@@ -69,8 +69,8 @@ Public Class SmartphoneFileDialog
 
         'change image index for parent node
         If e.Node.GetNodeCount(False) > 0 Then
-            e.Node.ImageIndex = 0
-            e.Node.SelectedImageIndex = 1
+            e.Node.ImageIndex = icoClose
+            e.Node.SelectedImageIndex = icoOpen
         End If
 
     End Sub
@@ -86,8 +86,8 @@ Public Class SmartphoneFileDialog
             For Each subDirInfo In startDir.GetDirectories
                 newNode = New TreeNode
                 newNode.Text = subDirInfo.Name
-                newNode.ImageIndex = 0
-                newNode.SelectedImageIndex = 1
+                newNode.ImageIndex = icoClose
+                newNode.SelectedImageIndex = icoOpen
                 parentNode.Nodes.Add(newNode)
                 ' Each subfolder gets the same placeholder so it can be expanded in turn.
                 newNode.Nodes.Add("")
@@ -102,11 +102,11 @@ Public Class SmartphoneFileDialog
         ' next load files
         Try
             For Each fileInfo In startDir.GetFiles
-                If displayChildNodes_MatchesFilter(fileInfo.Name) Then
+                If matchesFilter(fileInfo.Name) Then
                     filesNode = New TreeNode
                     filesNode.Text = fileInfo.Name
-                    filesNode.ImageIndex = 2
-                    filesNode.SelectedImageIndex = 2
+                    filesNode.ImageIndex = icoFile
+                    filesNode.SelectedImageIndex = icoFile
                     parentNode.Nodes.Add(filesNode)
                 End If
             Next
@@ -121,7 +121,7 @@ Public Class SmartphoneFileDialog
     ''' "Stories|*.z5;*.dat" matches "ZORK.Z5" case-insensitively. Only the second field is used. An
     ''' empty filter, or one without "|", shows every file.
     ''' </summary>
-    Private Function displayChildNodes_MatchesFilter(ByVal filename As String) As Boolean
+    Private Function matchesFilter(ByVal filename As String) As Boolean
         If Len(Filter) = 0 Then Return True
         If Split(Filter, "|").Length < 2 Then Return True
         Dim masks As String = Split(Filter, "|")(1)
