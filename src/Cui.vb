@@ -48,8 +48,7 @@ Public Class CUI
 
     Public Overrides Function getCursorPosition() As Point
         ' Always reports 0,0, whatever position was last set.
-        Dim ptCursor As New Point(0, 0)
-        Return (ptCursor)
+        Return New Point(0, 0)
     End Function
 
     ' Get default background colour
@@ -100,31 +99,27 @@ Public Class CUI
     ' Get the size of the font used on the screen
 
     Public Overrides Function getFontSize() As Size
-        Dim sizFont As New Size(11, 11)
-        Return (sizFont)
+        Return New Size(11, 11)
     End Function
 
     ' Get the size of the screen
 
     Public Overrides Function getScreenCharacters() As Size
-        Dim scrChars As New Size(80, 24)
-        Return (scrChars)
+        Return New Size(80, 24)
     End Function
 
     ' Get the size of the screen in pixels
 
     Public Overrides Function getScreenUnits() As Size
         ' 880 x 264 is the 80 x 24 character grid times the 11 x 11 font size.
-        Dim sizScreen As New Size(880, 264)
-        Return (sizScreen)
+        Return New Size(880, 264)
     End Function
 
     ' Get the size of a window in pixels
 
     Public Overrides Function getWindowSize(ByVal window As Integer) As Size
         ' Every window reports the full screen size.
-        Dim sizWindow As New Size(880, 264)
-        Return (sizWindow)
+        Return New Size(880, 264)
     End Function
 
     ' Tell the game about our capabilities

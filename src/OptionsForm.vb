@@ -29,8 +29,8 @@ Public Class OptionsForm
     End Sub
     Friend Sub GetSettings(ByVal settings As COptions)
         ' With no selection, the index is -1, which gives 5.
-        settings.StatusFontSize = CInt(cboStatusFontSize.SelectedIndex + 6)
-        settings.StoryFontSize = CInt(cboStoryFontSize.SelectedIndex + 6)
+        settings.StatusFontSize = cboStatusFontSize.SelectedIndex + 6
+        settings.StoryFontSize = cboStoryFontSize.SelectedIndex + 6
         settings.Maximize = chkMaximize.Checked
     End Sub
 

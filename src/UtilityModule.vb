@@ -32,7 +32,7 @@ Module UtilityModule
 
     Function GetPlatformType(ByVal onError As String) As String
         Dim uiAction As UInteger = SystemParametersInfoActions.SPI_GETPLATFORMTYPE
-        Dim uiParam As UInteger = 0
+        Dim fWinIni As UInteger = 0
         Dim uiStringBufferSize As UInteger
         Dim sbPlatformTypeString As System.Text.StringBuilder
         Dim retval As Integer
@@ -41,7 +41,7 @@ Module UtilityModule
         sbPlatformTypeString = New System.Text.StringBuilder(CInt(uiStringBufferSize))
         ' The buffer's capacity of 50 characters is passed as uiParam so the call knows how much
         ' it may write. An fWinIni of 0 means no settings are changed.
-        retval = SystemParametersInfo4Strings(uiAction, sbPlatformTypeString.Capacity, sbPlatformTypeString, uiParam)
+        retval = SystemParametersInfo4Strings(uiAction, sbPlatformTypeString.Capacity, sbPlatformTypeString, fWinIni)
         If (retval = 0) Then
             Return onError
         Else
